@@ -1,0 +1,241 @@
+Imports System.Text
+Imports System.DirectoryServices
+Imports System.Runtime.InteropServices
+Public Class CommonFunctions
+
+    Private Const DUPLICATEIDERRORCODE As Integer = -2147019886
+    Private Const SAMACCOUNTNAMEATTR As String = "samAccountName"
+    Private Const USERPRINCIPALNAMEATTR As String = "userPrincipalName"
+    Private Const FIRSTNAMEATTR As String = "givenName"
+    Private Const LASTNAMEATTR As String = "sn"
+    Private Const USERACCOUNTCONTROLATTR As String = "userAccountControl"
+    Private Const PASSWORDSETATTR As String = "pwdLastSet"
+    Private Const MAILATTR = "mail"
+    Private Const ACTIVEUSER = "512"
+
+    Public Sub New()
+
+    End Sub
+
+    Public Function GetDomainInfo() As String
+        Try
+            Dim sysInfo As Object = CreateObject("ADSystemInfo")
+            Dim domainInfo As String = sysInfo.DomainDNSName
+            Return domainInfo
+        Catch
+            Throw
+        End Try
+
+    End Function
+
+    Public Function GetServerName() As String
+        Try
+            Dim sysinfo As Object = CreateObject("ADSystemInfo")
+            Dim domain As Object = sysinfo.GetAnyDCName()
+            Dim strArr() As String = domain.Split(".")
+            Return strArr(0)
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function AddUsers(ByRef userCollection As ArrayList) As Boolean
+        Dim retStatus As Boolean = True
+        Dim rootNode As DirectoryEntry 'This will be the root node for CN=Users container
+        Dim childNode As DirectoryEntry 'This will hold the child node i.e user
+        Dim dc As String 'dc=contoso,dc=com (for e.g)
+        Dim dnArr() As String
+        Dim splitdc As String
+        Dim errorOccured As Boolean
+        Dim server As String
+        Dim rootNodeFullName As StringBuilder
+        Dim userName As String
+        Dim firstName As String
+        Dim lastName As String
+        Dim cnFormat As String
+        Dim userArr() As String
+        Dim inputFormat As String
+        Try
+            server = GetServerName()
+            dc = GetDomainInfo()
+            errorOccured = False ' <-- Only Going to be used in case of exception
+
+            inputFormat = "LDAP://{0}/CN=Users,"
+            rootNodeFullName = New StringBuilder(100)
+            rootNodeFullName = rootNodeFullName.AppendFormat(inputFormat, server)
+
+            dnArr = dc.Split("."c)
+            For Each splitdc In dnArr
+                rootNodeFullName.Append("DC=")
+                rootNodeFullName.Append(splitdc)
+                rootNodeFullName.Append(",")
+            Next
+            'Remove the appended , at the end
+            rootNodeFullName.Remove(rootNodeFullName.Length - 1, 1)
+            'Bind to the CN=Users, DC=Com container
+            rootNode = New DirectoryEntry(rootNodeFullName.ToString())
+            childNode = New DirectoryEntry()
+
+            For Each userArr In userCollection
+                cnFormat = "CN={0}"
+                cnFormat = String.Format(cnFormat, userArr(0))
+                'Create the user
+                childNode = rootNode.Children.Add(cnFormat, "User")
+
+                'Set the account names and enable the account
+                childNode.Properties(SAMACCOUNTNAMEATTR).Add(userArr(0))
+                childNode.Properties(USERPRINCIPALNAMEATTR).Add(userArr(0))
+                childNode.Properties(USERACCOUNTCONTROLATTR).Add(ACTIVEUSER)
+                childNode.Properties(PASSWORDSETATTR).Add("-1")
+
+
+                'Firstname and Lastname properties has to be added to the user
+                childNode.Properties(FIRSTNAMEATTR).Add(userArr(1))
+                If userArr(2).Trim() <> "" Then
+                    childNode.Properties(LASTNAMEATTR).Add(userArr(2))
+                End If
+
+                'Add the user
+                Try
+                    childNode.CommitChanges()
+                Catch ex As COMException
+                    If ex.ErrorCode = DUPLICATEIDERRORCODE Then
+                        WriteLine(1, userArr(0) + " already exists.")
+                    End If
+                    errorOccured = True
+                    retStatus = False
+                End Try
+
+                'This is for subsequent user add
+                inputFormat = String.Format("CN={0},", userArr(0))
+                'Insert the cn after the server part
+                rootNodeFullName.Insert(8 + server.Length, inputFormat)
+
+                'If userAdd is successful go for the rest
+                If errorOccured = False Then
+                    'Mailbox enable user
+                    CreateMailBox(rootNodeFullName.ToString())
+
+                    'Add a password of your choice
+                    rootNode = Nothing
+                    rootNode = New DirectoryEntry(rootNodeFullName.ToString())
+                    Dim obj As Object
+                    obj = rootNode.NativeObject
+                    obj.SetPassword("")
+
+                    'Add the email address now
+                    rootNode.Properties(MAILATTR).Add(userArr(0) + "@" + dc)
+                    'Now commit the changes
+                    rootNode.CommitChanges()
+
+                    'Enable IM 
+                    EnableIM(rootNodeFullName.ToString())
+
+                End If
+
+                'Now remove the cn from the rootNode path
+                rootNodeFullName.Remove(8 + server.Length, inputFormat.Length)
+
+                'Reset the error flag
+                errorOccured = False
+                rootNode = Nothing
+                rootNode = New DirectoryEntry(rootNodeFullName.ToString())
+
+            Next
+        Catch excep As COMException
+
+            Throw
+        End Try
+        Return retStatus
+    End Function
+
+    Public Function EnableIM(ByVal ldapPath As String)
+        Dim pVirtualServer As Object
+        Dim objVirtualServers As Object
+        Dim pUser As Object
+        Dim pIMViewMyIMAddress As Object
+        Dim pIMEnableUser As Object
+        Dim pWinNTEnableUser As Object
+
+        Dim adIMAdmin As Object = CreateObject("MSExchangeIM.IMUserAdmin")
+        Dim imServers As Object = CreateObject("MSExchangeIM.IMServers")
+        Dim userGUP As Object = GetObject(ldapPath)
+        Dim strEmailAddress As Object
+        strEmailAddress = adIMAdmin.UserEmailAlias(userGUP)
+        pIMViewMyIMAddress = adIMAdmin.IMDomain(adIMAdmin.UserEmailDomain(userGUP))
+        pWinNTEnableUser = adIMAdmin.EnableUser(userGUP, strEmailAddress, pIMViewMyIMAddress, imServers(GetServerName()).VirtualServers(1))
+        userGUP.SetInfo()
+    End Function
+
+    Public Sub CreateMailBox(ByVal LDAPUserPath As String)
+        Dim userEntry As DirectoryEntry = New DirectoryEntry(LDAPUserPath)
+        Dim usrObj As Object = userEntry.NativeObject
+        Dim ldapPath As String
+        GetLDAPForMailBox(ldapPath)
+        usrObj.CreateMailbox(ldapPath)
+        usrObj.EnableStoreDefaults = True
+        userEntry.CommitChanges()
+    End Sub
+
+    Private Sub GetLDAPForMailBox(ByRef ldapPath As String)
+        Dim conn As Object = CreateObject("ADODB.Connection")
+        Dim cmd As Object = CreateObject("ADODB.Command")
+        Dim record As Object = CreateObject("ADODB.Recordset")
+        Dim rootDSE As Object = GetObject("LDAP://RootDSE")
+        Dim baseDN As Object = rootDSE.Get("configurationNamingContext")
+        Dim orgCategory As String
+        Dim cn As String
+        Dim exchangeServerName As String
+        conn.Provider = "ADsDSOObject"
+        conn.Open("ADs Provider")
+        orgCategory = "<LDAP://" & baseDN & ">;(objectCategory=msExchOrganizationContainer);name,cn,distinguishedName;subtree"
+        cmd.ActiveConnection = conn
+        cmd.CommandText = orgCategory
+        record = cmd.Execute
+        While Not record.EOF
+            cn = record.Fields("cn").Value
+            record.MoveNext()
+        End While
+        GetExchangeServerName(exchangeServerName)
+        ldapPath = "LDAP://CN=Mailbox Store ({0}),CN=First Storage Group,CN=InformationStore,CN={0},CN=Servers,CN=First Administrative Group,CN=Administrative Groups,CN={1},CN=Microsoft Exchange,CN=Services,CN=Configuration,"
+        Dim sb As New StringBuilder(100)
+        sb = sb.AppendFormat(ldapPath, exchangeServerName, cn)
+        Dim ldapDCPart As String() = GetDomainInfo().Split("."c)
+        Dim dc As String
+        For Each dc In ldapDCPart
+            sb.Append("DC=")
+            sb.Append(dc)
+            sb.Append(",")
+        Next
+        sb.Remove(sb.Length - 1, 1)
+        ldapPath = sb.ToString()
+        record.Close()
+        conn.Close()
+        record = Nothing
+        cmd = Nothing
+        conn = Nothing
+        rootDSE = Nothing
+    End Sub
+
+    Private Function GetExchangeServerName(ByRef exchangeServerName As String)
+        Dim conn As Object = CreateObject("ADODB.Connection")
+        Dim cmd As Object = CreateObject("ADODB.Command")
+        Dim record As Object = CreateObject("ADODB.Recordset")
+        Dim rootDSE As Object = GetObject("LDAP://RootDSE")
+        Dim baseDN As Object = rootDSE.Get("configurationNamingContext")
+        Dim queryStr As String
+        conn.Provider = "ADsDSOObject"
+        conn.Open("ADs Provider")
+        queryStr = "<LDAP://" & baseDN & ">;(objectCategory=msExchExchangeServer);name,serialNumber;subtree"
+        cmd.ActiveConnection = conn
+        cmd.CommandText = queryStr
+        record = cmd.Execute
+        While Not record.EOF
+            exchangeServerName = record.Fields("name").Value
+            record.MoveNext()
+        End While
+        record.Close()
+        conn.Close()
+    End Function
+
+End Class
