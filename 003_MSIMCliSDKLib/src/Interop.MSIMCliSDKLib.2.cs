@@ -199,7 +199,6 @@ namespace MSIMCliSDKLib
 
         public void Dispose()
         {
-            this.Finalize();
             GC.SuppressFinalize(this);
         }
 
@@ -565,7 +564,6 @@ namespace MSIMCliSDKLib
 
         public void Dispose()
         {
-            this.Finalize();
             GC.SuppressFinalize(this);
         }
 
