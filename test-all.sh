@@ -3,5 +3,10 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# ADUtil's tests show its windows on an Xvfb display.
+export DISPLAY=:98
+Xvfb :98 -screen 0 1024x768x24 > /dev/null 2>&1 &
+services=$!
+trap 'kill $services 2> /dev/null' EXIT
 dotnet build BackEnd.slnx
 dotnet test BackEnd.slnx --no-build
