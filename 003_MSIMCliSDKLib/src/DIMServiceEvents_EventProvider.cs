@@ -99,8 +99,9 @@ namespace MSIMCliSDKLib
 			{
 				// The count is taken before any removal. The loop breaks right after removing, so
 				// shifted indices never matter, and the saved count shows whether this helper was
-				// the only one.
-				int iListSize = m_aEventSinkHelpers.Count;
+				// the only one. With no list (before the first add_ or after the last helper was
+				// removed) the count is 0 and nothing changes.
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -167,7 +168,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -224,7 +225,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -281,7 +282,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -338,7 +339,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -394,7 +395,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -451,7 +452,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -508,7 +509,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -565,7 +566,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -622,7 +623,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -678,7 +679,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -735,7 +736,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -792,7 +793,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -849,7 +850,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -906,7 +907,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -962,7 +963,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -1019,7 +1020,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -1076,7 +1077,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -1133,7 +1134,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -1190,7 +1191,7 @@ namespace MSIMCliSDKLib
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iListSize = m_aEventSinkHelpers.Count;
+				int iListSize = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int iIndex=0; iIndex<iListSize; iIndex++)
 				{
 					DIMServiceEvents_SinkHelper aSink = (DIMServiceEvents_SinkHelper)m_aEventSinkHelpers[iIndex];
@@ -1224,11 +1225,19 @@ namespace MSIMCliSDKLib
 		}
 
 		/// <summary>
-		/// Only suppresses finalization and releases no connection. Advised helpers end only
-		/// through the matching remove_ calls.
+		/// Unadvises every helper still advised and clears both fields, so no event reaches a
+		/// handler after Dispose.
 		/// </summary>
 		public void Dispose()
 		{
+			lock(this)
+			{
+				if(m_aEventSinkHelpers != null)
+					foreach(DIMServiceEvents_SinkHelper aSink in m_aEventSinkHelpers)
+						m_ConnectionPoint.Unadvise(aSink.m_dwCookie);
+				m_ConnectionPoint = null;
+				m_aEventSinkHelpers = null;
+			}
 			GC.SuppressFinalize(this);
 		}
 	}

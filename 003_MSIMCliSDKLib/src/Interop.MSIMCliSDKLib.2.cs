@@ -197,8 +197,20 @@ namespace MSIMCliSDKLib
             }
         }
 
+        /// <summary>
+        /// Unadvises every sink still advised and clears both fields, so no event reaches a
+        /// handler after Dispose.
+        /// </summary>
         public void Dispose()
         {
+            lock (this)
+            {
+                if (this.m_aEventSinkHelpers != null)
+                    foreach (DMSIMHostEvents_SinkHelper helper in this.m_aEventSinkHelpers)
+                        this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
+                this.m_ConnectionPoint = null;
+                this.m_aEventSinkHelpers = null;
+            }
             GC.SuppressFinalize(this);
         }
 
@@ -231,8 +243,9 @@ namespace MSIMCliSDKLib
             try
             {
                 // Count is read before removal; the loop stops at the first match, so removing an
-                // item never shifts an index it still visits.
-                int count = this.m_aEventSinkHelpers.Count;
+                // item never shifts an index it still visits. With no list (nothing added, or the
+                // last sink removed) the count is 0 and nothing changes.
+                int count = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int i = 0; i < count; i++)
                 {
                     DMSIMHostEvents_SinkHelper helper = (DMSIMHostEvents_SinkHelper) this.m_aEventSinkHelpers[i];
@@ -272,7 +285,7 @@ namespace MSIMCliSDKLib
             Monitor.Enter(this);
             try
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int i = 0; i < count; i++)
                 {
                     DMSIMHostEvents_SinkHelper helper = (DMSIMHostEvents_SinkHelper) this.m_aEventSinkHelpers[i];
@@ -303,7 +316,7 @@ namespace MSIMCliSDKLib
             Monitor.Enter(this);
             try
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int i = 0; i < count; i++)
                 {
                     DMSIMHostEvents_SinkHelper helper = (DMSIMHostEvents_SinkHelper) this.m_aEventSinkHelpers[i];
@@ -562,8 +575,20 @@ namespace MSIMCliSDKLib
             }
         }
 
+        /// <summary>
+        /// Unadvises every sink still advised and clears both fields, so no event reaches a
+        /// handler after Dispose.
+        /// </summary>
         public void Dispose()
         {
+            lock (this)
+            {
+                if (this.m_aEventSinkHelpers != null)
+                    foreach (DMSIMWindowEvents_SinkHelper helper in this.m_aEventSinkHelpers)
+                        this.m_ConnectionPoint.Unadvise(helper.m_dwCookie);
+                this.m_ConnectionPoint = null;
+                this.m_aEventSinkHelpers = null;
+            }
             GC.SuppressFinalize(this);
         }
 
@@ -591,7 +616,7 @@ namespace MSIMCliSDKLib
             Monitor.Enter(this);
             try
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int i = 0; i < count; i++)
                 {
                     DMSIMWindowEvents_SinkHelper helper = (DMSIMWindowEvents_SinkHelper) this.m_aEventSinkHelpers[i];
@@ -623,7 +648,7 @@ namespace MSIMCliSDKLib
             Monitor.Enter(this);
             try
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int i = 0; i < count; i++)
                 {
                     DMSIMWindowEvents_SinkHelper helper = (DMSIMWindowEvents_SinkHelper) this.m_aEventSinkHelpers[i];
@@ -654,7 +679,7 @@ namespace MSIMCliSDKLib
             Monitor.Enter(this);
             try
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int i = 0; i < count; i++)
                 {
                     DMSIMWindowEvents_SinkHelper helper = (DMSIMWindowEvents_SinkHelper) this.m_aEventSinkHelpers[i];
@@ -685,7 +710,7 @@ namespace MSIMCliSDKLib
             Monitor.Enter(this);
             try
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int i = 0; i < count; i++)
                 {
                     DMSIMWindowEvents_SinkHelper helper = (DMSIMWindowEvents_SinkHelper) this.m_aEventSinkHelpers[i];
@@ -717,7 +742,7 @@ namespace MSIMCliSDKLib
             Monitor.Enter(this);
             try
             {
-                int count = this.m_aEventSinkHelpers.Count;
+                int count = this.m_aEventSinkHelpers == null ? 0 : this.m_aEventSinkHelpers.Count;
                 for (int i = 0; i < count; i++)
                 {
                     DMSIMWindowEvents_SinkHelper helper = (DMSIMWindowEvents_SinkHelper) this.m_aEventSinkHelpers[i];

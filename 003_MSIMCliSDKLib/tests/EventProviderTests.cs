@@ -122,6 +122,31 @@ namespace MSIMCliSDKLib.Tests
         }
 
         [Fact]
+        public void RemovingBeforeAnyAddOrAfterTheLastRemovalDoesNothing()
+        {
+            var service = Events<DIMServiceEvents_Event>(client);
+            var host = Events<DMSIMHostEvents_Event>(client);
+            var window = Events<DMSIMWindowEvents_Event>(client);
+            DIMServiceEvents_OnLogoffEventHandler onLogoff = code => calls.Add("logoff " + code);
+            DMSIMHostEvents_OnClickUserNotifyEventHandler onClick = a => calls.Add("click " + a);
+            DMSIMWindowEvents_OnCloseEventHandler onClose = (int a, ref object b) => calls.Add("close " + a);
+
+            service.remove_OnLogoff(onLogoff);
+            host.remove_OnClickUserNotify(onClick);
+            window.remove_OnClose(onClose);
+
+            service.add_OnLogoff(onLogoff);
+            service.remove_OnLogoff(onLogoff);
+            service.remove_OnLogoff(onLogoff);
+            host.add_OnClickUserNotify(onClick);
+            host.remove_OnClickUserNotify(onClick);
+            host.remove_OnClickUserNotify(onClick);
+            Assert.Equal(0, client.AdvisedSinks<DIMServiceEvents>());
+            Assert.Equal(0, client.AdvisedSinks<DMSIMHostEvents>());
+            Assert.Empty(calls);
+        }
+
+        [Fact]
         public void LastRemovalReleasesThePointAndTheNextAddLooksItUpAgain()
         {
             var host = Events<DMSIMHostEvents_Event>(client);
