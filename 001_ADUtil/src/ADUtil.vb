@@ -49,9 +49,10 @@ Public Class ADUtil
         Dim args As String()
         Try
 
-            ' With no arguments, Command() is empty and Split returns one empty element, so
-            ' args(0) always exists and the blank check below selects interactive mode.
-            args = Command().Split(" "c)
+            ' Split at each space outside double quotes, so a quoted path keeps its spaces. With no
+            ' arguments, Command() is empty and Split returns one empty element, so args(0) always
+            ' exists and the blank check below selects interactive mode.
+            args = Regex.Split(Command(), " (?=(?:[^""]*""[^""]*"")*[^""]*$)")
 
             Try
                 ' Output mode truncates any existing log. A failure to open it is read as the file
@@ -240,12 +241,15 @@ Public Class ADUtil
 
     ''' <summary>
     ''' Sends every queued user in one call. The form and queue are cleared only if AddUsers returns
-    ''' without throwing.
+    ''' True; when a user could not be created, the queue stays as it was for another submit.
     ''' </summary>
     Private Sub btnSubmit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSubmit.Click
         Try
             Dim commFunc As CommonFunctions = New CommonFunctions()
-            commFunc.AddUsers(userCollection)
+            If commFunc.AddUsers(userCollection) = False Then
+                MsgBox("User details inserted into Active Directory." & vbCr & "Errors occured. Please see the log file at " & Environment.CurrentDirectory & "\Log.txt")
+                Exit Sub
+            End If
             MsgBox("User details inserted successfully.")
             txtFirstName.Text = ""
             txtLastName.Text = ""

@@ -116,12 +116,13 @@ Public Class CommonFunctions
                     'Mailbox enable user
                     CreateMailBox(rootNodeFullName.ToString())
 
-                    'Add a password of your choice
+                    'Add the password of the InitialPassword setting, to be changed at the first logon
                     rootNode = Nothing
                     rootNode = New DirectoryEntry(rootNodeFullName.ToString())
                     Dim obj As Object
                     obj = rootNode.NativeObject
-                    obj.SetPassword("")
+                    obj.SetPassword(System.Configuration.ConfigurationManager.AppSettings("InitialPassword"))
+                    rootNode.Properties(PASSWORDSETATTR).Value = "0"
 
                     'Add the email address now
                     rootNode.Properties(MAILATTR).Add(userArr(0) + "@" + dc)

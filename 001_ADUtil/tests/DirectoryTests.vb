@@ -1,3 +1,4 @@
+Imports System.Configuration
 Imports System.IO
 Imports Xunit
 
@@ -13,10 +14,11 @@ Public Class DirectoryTests
         Assert.Equal("user", CStr(user("objectClass")), ignoreCase:=True)
         Assert.Equal(id, CStr(user("userPrincipalName")))
         Assert.Equal("512", CStr(user("userAccountControl")))
-        Assert.Equal("-1", CStr(user("pwdLastSet")))
+        Assert.Equal("0", CStr(user("pwdLastSet")))
         Assert.Equal(firstName, CStr(user("givenName")))
         If lastName = "" Then Assert.False(user.ContainsKey("sn")) Else Assert.Equal(lastName, CStr(user("sn")))
-        Assert.True(PasswordIs(user("userPassword"), ""))
+        Assert.True(PasswordIs(user("userPassword"), ConfigurationManager.AppSettings("InitialPassword")))
+        Assert.False(PasswordIs(user("userPassword"), ""))
         Assert.Equal(id & "@example.com", CStr(user("mail")))
         Assert.Equal(Store, CStr(user("homeMDB")), ignoreCase:=True)
         Assert.Equal("TRUE", CStr(user("mDBUseDefaults")))
@@ -65,15 +67,30 @@ Public Class DirectoryTests
     End Sub
 
     <Fact>
+    Public Sub SubmitKeepsTheQueueAndPointsToTheLogWhenAUserIsNotCreated()
+        Dim taken As String = NewId("cn"), fresh As String = NewId("u")
+        Seed(taken, NewId("other"))
+        Dim workDir As String = ADUtilRun.NewWorkDir()
+        Dim run As New ADUtilRun(workDir, "",
+            "set txtUserId " & taken, "set txtFirstName Ann", "click btnAdd",
+            "set txtUserId " & fresh, "set txtFirstName Bo", "click btnAdd",
+            "click btnSubmit", "state")
+        Assert.Equal({"msgbox: User details inserted into Active Directory.", "Errors occured. Please see the log file at " & workDir & "\Log.txt",
+                      "state: focus=txtUserId list=" & taken & "," & fresh & " id= first= last="}, run.Output)
+        Assert.Equal("""" & taken & " already exists.""", run.Log.Trim())
+        AssertCreated(fresh, "Bo", "")
+    End Sub
+
+    <Fact>
     Public Sub BatchCreatesEveryUserOfAFileInAnotherFolder()
         Dim first As String = NewId("x"), second As String = NewId("y")
         Dim workDir As String = ADUtilRun.NewWorkDir()
-        Directory.CreateDirectory(Path.Combine(workDir, "in"))
-        File.WriteAllText(Path.Combine(workDir, "in", "users.xml"),
+        Directory.CreateDirectory(Path.Combine(workDir, "in dir"))
+        File.WriteAllText(Path.Combine(workDir, "in dir", "users.xml"),
             "<Users><UserDetails UserId=""" & first & """ FirstName=""Ann"" LastName=""Lee"" />" &
             "<UserDetails UserId=""" & second & """ FirstName=""Bo"" LastName="""" /></Users>")
 
-        Dim run As New ADUtilRun(workDir, "/batch in/users.xml")
+        Dim run As New ADUtilRun(workDir, "/batch ""in dir/users.xml""")
 
         Assert.Equal({"msgbox: User details inserted successfully into Active Directory."}, run.Output)
         AssertCreated(first, "Ann", "Lee")

@@ -13,11 +13,12 @@ Public Module TestDirectory
         Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function
 
-    Public Sub Seed(id As String)
+    ''' <summary>A user named id, whose account name is accountName when given, else id.</summary>
+    Public Sub Seed(id As String, Optional accountName As String = Nothing)
         Using users As New System.DirectoryServices.DirectoryEntry(UsersPath)
             Dim user As System.DirectoryServices.DirectoryEntry = users.Children.Add("CN=" & id, "user")
             user.Properties("objectClass").Add("user")
-            user.Properties("sAMAccountName").Add(id)
+            user.Properties("sAMAccountName").Add(If(accountName, id))
             user.CommitChanges()
         End Using
     End Sub
