@@ -224,19 +224,19 @@ Public Class ADUtil
             bindPath.Append("DC=" & element & ",")
         Next
         bindPath.Remove(bindPath.Length - 1, 1)
-        Dim searchRoot As New DirectoryEntry(bindPath.ToString())
-        Dim userADSearcher As DirectorySearcher = New DirectorySearcher(searchRoot)
-        userADSearcher.PropertiesToLoad.Add("samAccountName")
-        Dim ldapFilterFmt As String = "(samAccountName={0})"
-        ' The ID is escaped for the LDAP filter syntax. Backslash is replaced first so that the
-        ' backslashes added by the later replacements are not escaped again.
-        ldapFilterFmt = String.Format(ldapFilterFmt, txtUserId.Text.Replace("\", "\5c").Replace("*", "\2a").Replace("(", "\28").Replace(")", "\29"))
-        userADSearcher.Filter = ldapFilterFmt
-        If userADSearcher.FindOne() Is Nothing Then
-            Return True
-        Else
-            Return False
-        End If
+        Using searchRoot As New DirectoryEntry(bindPath.ToString()), userADSearcher As DirectorySearcher = New DirectorySearcher(searchRoot)
+            userADSearcher.PropertiesToLoad.Add("samAccountName")
+            Dim ldapFilterFmt As String = "(samAccountName={0})"
+            ' The ID is escaped for the LDAP filter syntax. Backslash is replaced first so that the
+            ' backslashes added by the later replacements are not escaped again.
+            ldapFilterFmt = String.Format(ldapFilterFmt, txtUserId.Text.Replace("\", "\5c").Replace("*", "\2a").Replace("(", "\28").Replace(")", "\29"))
+            userADSearcher.Filter = ldapFilterFmt
+            If userADSearcher.FindOne() Is Nothing Then
+                Return True
+            Else
+                Return False
+            End If
+        End Using
     End Function
 
     ''' <summary>
@@ -286,7 +286,7 @@ Public Class ADUtil
             txtUserId.Focus()
             Return False
         End If
-        Dim regex As Regex = New Regex("^[a-zA-Z0-9 \$._-`~@&amp;#%!^(){}'-]+$")
+        Dim regex As Regex = New Regex("^[a-zA-Z0-9 \$._-`~@&#%!^(){}'-]+$")
         If regex.IsMatch(txtUserId.Text) = False Then
             MsgBox("Invalid User ID")
             txtUserId.Focus()

@@ -105,6 +105,7 @@ Public Class CommonFunctions
                     errorOccured = True
                     retStatus = False
                 End Try
+                childNode.Dispose()
 
                 'This is for subsequent user add
                 inputFormat = String.Format("CN={0},", userArr(0))
@@ -117,6 +118,7 @@ Public Class CommonFunctions
                     CreateMailBox(rootNodeFullName.ToString())
 
                     'Add the password of the InitialPassword setting, to be changed at the first logon
+                    rootNode.Dispose()
                     rootNode = Nothing
                     rootNode = New DirectoryEntry(rootNodeFullName.ToString())
                     Dim obj As Object
@@ -139,10 +141,12 @@ Public Class CommonFunctions
 
                 'Reset the error flag
                 errorOccured = False
+                rootNode.Dispose()
                 rootNode = Nothing
                 rootNode = New DirectoryEntry(rootNodeFullName.ToString())
 
             Next
+            rootNode.Dispose()
         Catch excep As COMException
 
             Throw
@@ -176,6 +180,7 @@ Public Class CommonFunctions
         usrObj.CreateMailbox(ldapPath)
         usrObj.EnableStoreDefaults = True
         userEntry.CommitChanges()
+        userEntry.Dispose()
     End Sub
 
     Private Sub GetLDAPForMailBox(ByRef ldapPath As String)

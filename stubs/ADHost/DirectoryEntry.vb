@@ -6,6 +6,8 @@
 Imports System.Runtime.InteropServices
 
 Public Class DirectoryEntry
+    Implements IDisposable
+
     Friend ReadOnly Inner As System.DirectoryServices.DirectoryEntry
 
     Public Sub New()
@@ -47,6 +49,10 @@ Public Class DirectoryEntry
             Return New ADsUser(Me)
         End Get
     End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Inner.Dispose()
+    End Sub
 
     Public Class ChildEntries
         Private ReadOnly parent As DirectoryEntry

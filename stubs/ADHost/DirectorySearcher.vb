@@ -4,6 +4,8 @@
 Imports System.Collections.Specialized
 
 Public Class DirectorySearcher
+    Implements IDisposable
+
     Private ReadOnly inner As System.DirectoryServices.DirectorySearcher
 
     Public Sub New(searchRoot As DirectoryEntry)
@@ -28,4 +30,8 @@ Public Class DirectorySearcher
     Public Function FindOne() As System.DirectoryServices.SearchResult
         Return inner.FindOne()
     End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        inner.Dispose()
+    End Sub
 End Class
