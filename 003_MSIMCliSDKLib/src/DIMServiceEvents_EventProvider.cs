@@ -38,11 +38,11 @@ namespace MSIMCliSDKLib
 			UCOMIConnectionPoint	aPoint = null;
             // The interface ID for FindConnectionPoint is built from a fixed 16-byte array and
             // names the outgoing interface that this provider connects to.
-            Guid rrid = new Guid(new byte[] { 148, 209, 83, 65, 33, 42, 202, 74, 141, 203, 192, 155, 234, 159, 126, 81 });
+            Guid riid = new Guid(new byte[] { 148, 209, 83, 65, 33, 42, 202, 74, 141, 203, 192, 155, 234, 159, 126, 81 });
             // If the container offers no point for this ID, the call fails with an exception
             // before either field is assigned, and the add_ that triggered it fails too.
-            m_ConnectionPointContainer.FindConnectionPoint(ref rrid, out aPoint);
-			m_ConnectionPoint = (UCOMIConnectionPoint)aPoint;
+            m_ConnectionPointContainer.FindConnectionPoint(ref riid, out aPoint);
+			m_ConnectionPoint = aPoint;
 			// A fresh list replaces any earlier one. Helpers dropped when the fields were last
 			// cleared are not carried over.
 			m_aEventSinkHelpers = new ArrayList();
