@@ -20,8 +20,7 @@ Public Class CommonFunctions
     Public Function GetDomainInfo() As String
         Try
             Dim sysInfo As Object = CreateObject("ADSystemInfo")
-            Dim domainInfo As String = sysInfo.DomainDNSName
-            Return domainInfo
+            Return sysInfo.DomainDNSName
         Catch
             Throw
         End Try
@@ -31,8 +30,8 @@ Public Class CommonFunctions
     Public Function GetServerName() As String
         Try
             Dim sysinfo As Object = CreateObject("ADSystemInfo")
-            Dim domain As Object = sysinfo.GetAnyDCName()
-            Dim strArr() As String = domain.Split(".")
+            Dim dcName As Object = sysinfo.GetAnyDCName()
+            Dim strArr() As String = dcName.Split(".")
             Return strArr(0)
         Catch
             Throw
@@ -43,28 +42,25 @@ Public Class CommonFunctions
         Dim retStatus As Boolean = True
         Dim rootNode As DirectoryEntry 'This will be the root node for CN=Users container
         Dim childNode As DirectoryEntry 'This will hold the child node i.e user
-        Dim dc As String 'dc=contoso,dc=com (for e.g)
+        Dim domainName As String 'contoso.com (for e.g)
         Dim dnArr() As String
         Dim splitdc As String
         Dim errorOccured As Boolean
         Dim server As String
         Dim rootNodeFullName As StringBuilder
-        Dim userName As String
-        Dim firstName As String
-        Dim lastName As String
         Dim cnFormat As String
         Dim userArr() As String
         Dim inputFormat As String
         Try
             server = GetServerName()
-            dc = GetDomainInfo()
+            domainName = GetDomainInfo()
             errorOccured = False ' <-- Only Going to be used in case of exception
 
             inputFormat = "LDAP://{0}/CN=Users,"
             rootNodeFullName = New StringBuilder(100)
             rootNodeFullName = rootNodeFullName.AppendFormat(inputFormat, server)
 
-            dnArr = dc.Split("."c)
+            dnArr = domainName.Split("."c)
             For Each splitdc In dnArr
                 rootNodeFullName.Append("DC=")
                 rootNodeFullName.Append(splitdc)
@@ -127,7 +123,7 @@ Public Class CommonFunctions
                     rootNode.Properties(PASSWORDSETATTR).Value = "0"
 
                     'Add the email address now
-                    rootNode.Properties(MAILATTR).Add(userArr(0) + "@" + dc)
+                    rootNode.Properties(MAILATTR).Add(userArr(0) + "@" + domainName)
                     'Now commit the changes
                     rootNode.CommitChanges()
 
@@ -154,23 +150,18 @@ Public Class CommonFunctions
         Return retStatus
     End Function
 
-    Public Function EnableIM(ByVal ldapPath As String)
-        Dim pVirtualServer As Object
-        Dim objVirtualServers As Object
-        Dim pUser As Object
-        Dim pIMViewMyIMAddress As Object
-        Dim pIMEnableUser As Object
-        Dim pWinNTEnableUser As Object
+    Public Sub EnableIM(ByVal ldapPath As String)
+        Dim imDomain As Object
 
         Dim adIMAdmin As Object = CreateObject("MSExchangeIM.IMUserAdmin")
         Dim imServers As Object = CreateObject("MSExchangeIM.IMServers")
-        Dim userGUP As Object = GetObject(ldapPath)
-        Dim strEmailAddress As Object
-        strEmailAddress = adIMAdmin.UserEmailAlias(userGUP)
-        pIMViewMyIMAddress = adIMAdmin.IMDomain(adIMAdmin.UserEmailDomain(userGUP))
-        pWinNTEnableUser = adIMAdmin.EnableUser(userGUP, strEmailAddress, pIMViewMyIMAddress, imServers(GetServerName()).VirtualServers(1))
-        userGUP.SetInfo()
-    End Function
+        Dim userObject As Object = GetObject(ldapPath)
+        Dim emailAlias As Object
+        emailAlias = adIMAdmin.UserEmailAlias(userObject)
+        imDomain = adIMAdmin.IMDomain(adIMAdmin.UserEmailDomain(userObject))
+        adIMAdmin.EnableUser(userObject, emailAlias, imDomain, imServers(GetServerName()).VirtualServers(1))
+        userObject.SetInfo()
+    End Sub
 
     Public Sub CreateMailBox(ByVal LDAPUserPath As String)
         Dim userEntry As DirectoryEntry = New DirectoryEntry(LDAPUserPath)
@@ -189,14 +180,14 @@ Public Class CommonFunctions
         Dim record As Object = CreateObject("ADODB.Recordset")
         Dim rootDSE As Object = GetObject("LDAP://RootDSE")
         Dim baseDN As Object = rootDSE.Get("configurationNamingContext")
-        Dim orgCategory As String
+        Dim queryStr As String
         Dim cn As String
         Dim exchangeServerName As String
         conn.Provider = "ADsDSOObject"
         conn.Open("ADs Provider")
-        orgCategory = "<LDAP://" & baseDN & ">;(objectCategory=msExchOrganizationContainer);name,cn,distinguishedName;subtree"
+        queryStr = "<LDAP://" & baseDN & ">;(objectCategory=msExchOrganizationContainer);name,cn,distinguishedName;subtree"
         cmd.ActiveConnection = conn
-        cmd.CommandText = orgCategory
+        cmd.CommandText = queryStr
         record = cmd.Execute
         While Not record.EOF
             cn = record.Fields("cn").Value
@@ -223,7 +214,7 @@ Public Class CommonFunctions
         rootDSE = Nothing
     End Sub
 
-    Private Function GetExchangeServerName(ByRef exchangeServerName As String)
+    Private Sub GetExchangeServerName(ByRef exchangeServerName As String)
         Dim conn As Object = CreateObject("ADODB.Connection")
         Dim cmd As Object = CreateObject("ADODB.Command")
         Dim record As Object = CreateObject("ADODB.Recordset")
@@ -242,6 +233,6 @@ Public Class CommonFunctions
         End While
         record.Close()
         conn.Close()
-    End Function
+    End Sub
 
 End Class
