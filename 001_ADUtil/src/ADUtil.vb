@@ -75,14 +75,14 @@ Public Class ADUtil
                             Return
                         Else
                             Dim xmlDoc As XmlDocument = New XmlDocument()
-                            Dim directorySeperator As Char() = {"\"c, "/"c}
+                            Dim directorySeparator As Char() = {"\"c, "/"c}
                             ' Quotes are stripped from the file argument before it is used as a
                             ' path or search pattern.
                             args(1) = args(1).Replace("""", "")
                             ' A name with no slash or backslash is looked up in the current
                             ' directory; otherwise the text before the last separator is treated
                             ' as the directory.
-                            If args(1).LastIndexOfAny(directorySeperator) = -1 Then
+                            If args(1).LastIndexOfAny(directorySeparator) = -1 Then
                                 Dim curr_dirInfo As DirectoryInfo = New DirectoryInfo(Environment.CurrentDirectory)
                                 If curr_dirInfo.GetFiles(args(1)).Length = 0 Then
                                     WriteLine(1, "File not found")
@@ -102,14 +102,14 @@ Public Class ADUtil
                                 End If
                                 xmlDoc.Load(".\" & args(1))
                             Else
-                                Dim dir_dirInfo As DirectoryInfo = New DirectoryInfo(args(1).Substring(0, args(1).LastIndexOfAny(directorySeperator)))
+                                Dim dir_dirInfo As DirectoryInfo = New DirectoryInfo(args(1).Substring(0, args(1).LastIndexOfAny(directorySeparator)))
                                 If dir_dirInfo.Exists = False Then
                                     WriteLine(1, "Directory not found")
                                     MsgBox("Error occured. Please see the log file at " & logFileName)
                                     Me.Close()
                                     Return
                                 End If
-                                If dir_dirInfo.GetFiles(args(1).Substring(args(1).LastIndexOfAny(directorySeperator) + 1)).Length = 0 Then
+                                If dir_dirInfo.GetFiles(args(1).Substring(args(1).LastIndexOfAny(directorySeparator) + 1)).Length = 0 Then
                                     WriteLine(1, "File not found")
                                     MsgBox("Error occured. Please see the log file at " & logFileName)
                                     Me.Close()
@@ -180,7 +180,7 @@ Public Class ADUtil
 
     End Sub
 
-    Private Sub btnAdd_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click
+    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click
         Try
             ' Field rules run first, then the duplicate check that queries the directory. The list
             ' box and userCollection are only added to after both pass, which keeps them in step.
@@ -211,9 +211,9 @@ Public Class ADUtil
     ''' samAccountName under the directory's Users container.
     ''' </summary>
     Private Function ValidateUser() As Boolean
-        Dim userid As String()
-        For Each userid In userCollection
-            If String.Compare(userid(0), txtUserId.Text, True) = 0 Then
+        Dim userDetails As String()
+        For Each userDetails In userCollection
+            If String.Compare(userDetails(0), txtUserId.Text, True) = 0 Then
                 Return False
             End If
         Next
